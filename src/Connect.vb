@@ -118,10 +118,10 @@ Public Class Connect
                 Dim commandSend As Command
                 Dim commandGet As Command
                 commandSend = m_objDTE.Commands.AddNamedCommand(m_objAddIn, m_NAME_COMMAND1, "Send to SnipPit", "Send to SnipPit", True, 59, _
-                                                                    , 16)
+                                                                    Nothing, 16)
 
                 commandGet = m_objDTE.Commands.AddNamedCommand(m_objAddIn, m_NAME_COMMAND2, "Get/Edit from SnipPit", "Get/Edit from SnipPit", True, 59, _
-                                                                    , 16)
+                                                                    Nothing, 16)
 
 
                 Return

@@ -1,0 +1,84 @@
+' Test harness for the forms: an X display, and a watcher that reads and answers the
+' message boxes and input boxes that the forms show, one UI thread a test.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class Harness
+    ''' <summary>The text of every message box shown, in order.</summary>
+    Public Shared ReadOnly Messages As New List(Of String)
+    ''' <summary>What the next input boxes are answered with.</summary>
+    Public Shared ReadOnly Answers As New Queue(Of String)
+    ''' <summary>The working folder, where the forms' settings path C:\Program Files\SnipPit\ lies.</summary>
+    Public Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "snippit-tests-" & Process.GetCurrentProcess().Id)
+
+    Shared Sub New()
+        If String.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY")) Then
+            Process.Start("Xvfb", ":97 -screen 0 1280x1024x24")
+            Threading.Thread.Sleep(1000)
+            Environment.SetEnvironmentVariable("DISPLAY", ":97")
+        End If
+        Directory.CreateDirectory(Path.Combine(Folder, "C:", "Program Files", "SnipPit"))
+        Environment.CurrentDirectory = Folder
+    End Sub
+
+    ''' <summary>Writes the forms' settings file: the three lines of SnipPit.ini.</summary>
+    Public Shared Sub Settings(ByVal ParamArray lines() As String)
+        File.WriteAllLines(Path.Combine(Folder, "C:", "Program Files", "SnipPit", "SnipPit.ini"), lines)
+    End Sub
+
+    ''' <summary>Runs a test body on a UI thread of its own, with the dialog watcher going.</summary>
+    Public Shared Sub Run(ByVal body As Action)
+        Messages.Clear()
+        Answers.Clear()
+        Dim failure As Exception = Nothing
+        Dim ui As New Threading.Thread(
+            Sub()
+                Dim watcher As New Timer With {.Interval = 50}
+                AddHandler watcher.Tick, AddressOf Answer
+                watcher.Start()
+                Try
+                    body()
+                Catch ex As Exception
+                    failure = ex
+                End Try
+                watcher.Stop()
+                For Each form As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form))
+                    form.Dispose()
+                Next
+            End Sub)
+        ui.SetApartmentState(Threading.ApartmentState.STA)
+        ui.Start()
+        ui.Join()
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>Lets the UI thread handle what is queued, so modeless forms and timers go on.</summary>
+    Public Shared Sub Pump(Optional ByVal milliseconds As Integer = 200)
+        Dim until As Date = Now.AddMilliseconds(milliseconds)
+        Do While Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ''' <summary>Finds a control of a form by its name.</summary>
+    Public Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
+        Return DirectCast(form.Controls.Find(name, True)(0), T)
+    End Function
+
+    Public Shared Sub Click(ByVal form As Form, ByVal name As String)
+        Find(Of Button)(form, name).PerformClick()
+    End Sub
+
+    Private Shared Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
+        For Each form As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form))
+            If form.Modal AndAlso form.GetType().Name = "MessageBoxForm" Then
+                Messages.Add(CStr(form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)))
+                form.DialogResult = DialogResult.OK
+            ElseIf form.Modal AndAlso form.AcceptButton IsNot Nothing Then
+                Dim box As TextBox = form.Controls.OfType(Of TextBox)().First()
+                box.Text = If(Answers.Count > 0, Answers.Dequeue(), "")
+                form.AcceptButton.PerformClick()
+            End If
+        Next
+    End Sub
+End Class
