@@ -10,6 +10,9 @@ Public Class Harness
     ''' <summary>The working folder, where the forms' settings path C:\Program Files\SnipPit\ lies.</summary>
     Public Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "snippit-tests-" & Process.GetCurrentProcess().Id)
 
+    Private Shared server As Process
+    Private Shared address As String
+
     Shared Sub New()
         If String.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY")) Then
             Process.Start("Xvfb", ":97 -screen 0 1280x1024x24")
@@ -19,6 +22,36 @@ Public Class Harness
         Directory.CreateDirectory(Path.Combine(Folder, "C:", "Program Files", "SnipPit"))
         Environment.CurrentDirectory = Folder
     End Sub
+
+    ''' <summary>
+    ''' Starts the SQL Server stand-in once, with the schema and the logins of this user, BOB and
+    ''' CAROL (password "secret"), and empties its tables. Gives the server's address.
+    ''' </summary>
+    Public Shared Function Database() As String
+        If server Is Nothing Then
+            Dim built As String = AppDomain.CurrentDomain.BaseDirectory
+            Dim dll As String = Path.GetFullPath(Path.Combine(built, "..", "..", "..", "..", "stubs", "SqlServer", "bin", New DirectoryInfo(built).Parent.Name, "net10.0", "SqlServer.dll"))
+            server = Process.Start(New ProcessStartInfo("dotnet", String.Format("""{0}"" 0 ""{1}"" ""{2}"" ""{3}:secret"" BOB:secret CAROL:secret", dll, Path.Combine(Folder, "data"), Path.Combine(built, "SnipPit.sql"), Environment.UserName)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() server.Kill()
+            address = server.StandardOutput.ReadLine().Replace("listening on ", "")
+        End If
+        Execute("Delete from Keywords; Delete from Snippets; Delete from Authors; Delete from Languages")
+        Return address
+    End Function
+
+    ''' <summary>Runs SQL on the stand-in as this user; gives the first column of each row.</summary>
+    Public Shared Function Execute(ByVal sql As String) As List(Of String)
+        Dim values As New List(Of String)
+        Using connection As New Data.SqlClient.SqlConnection("server=" & address & ";uid=" & Environment.UserName & ";pwd=secret;initial catalog=SnipPit")
+            connection.Open()
+            Using reader = New Data.SqlClient.SqlCommand(sql, connection).ExecuteReader()
+                While reader.Read()
+                    values.Add(String.Format("{0}", reader(0)))
+                End While
+            End Using
+        End Using
+        Return values
+    End Function
 
     ''' <summary>Writes the forms' settings file: the three lines of SnipPit.ini.</summary>
     Public Shared Sub Settings(ByVal ParamArray lines() As String)
