@@ -11,7 +11,8 @@ Public Class Harness
     Public Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "snippit-tests-" & Process.GetCurrentProcess().Id)
 
     Private Shared server As Process
-    Private Shared address As String
+    ''' <summary>The stand-in's address, once Database has started it.</summary>
+    Public Shared Address As String
 
     Shared Sub New()
         If String.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY")) Then
