@@ -16,7 +16,8 @@ Public Class Harness
 
     Shared Sub New()
         If String.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY")) Then
-            Process.Start("Xvfb", ":97 -screen 0 1280x1024x24")
+            Dim display = Process.Start("Xvfb", ":97 -screen 0 1280x1024x24")
+            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() display.Kill()
             Threading.Thread.Sleep(1000)
             Environment.SetEnvironmentVariable("DISPLAY", ":97")
         End If
@@ -33,7 +34,7 @@ Public Class Harness
             Dim built As String = AppDomain.CurrentDomain.BaseDirectory
             Dim dll As String = Path.GetFullPath(Path.Combine(built, "..", "..", "..", "..", "stubs", "SqlServer", "bin", New DirectoryInfo(built).Parent.Name, "net10.0", "SqlServer.dll"))
             server = Process.Start(New ProcessStartInfo("dotnet", String.Format("""{0}"" 0 ""{1}"" ""{2}"" ""{3}:secret"" BOB:secret CAROL:secret", dll, Path.Combine(Folder, "data"), Path.Combine(built, "SnipPit.sql"), Environment.UserName)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() server.Kill()
+            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() server.Kill()
             address = server.StandardOutput.ReadLine().Replace("listening on ", "")
         End If
         Execute("Delete from Keywords; Delete from Snippets; Delete from Authors; Delete from Languages")
