@@ -13,7 +13,7 @@ Public Class AddFormTests
                 Assert.Equal(Environment.UserName, Harness.Find(Of TextBox)(form, "txtAuthor").Text)
                 Assert.False(Harness.Find(Of TextBox)(form, "txtAuthor").Enabled)
                 Assert.Equal("Dim x As Integer", Harness.Find(Of TextBox)(form, "txtCode").Text)
-                Assert.Equal(Harness.Database(), Harness.Find(Of Label)(form, "lblThedb").Text)
+                Assert.Equal(Harness.Address, Harness.Find(Of Label)(form, "lblThedb").Text)
             End Sub)
     End Sub
 

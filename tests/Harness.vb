@@ -26,14 +26,14 @@ Public Class Harness
     End Sub
 
     ''' <summary>
-    ''' Starts the SQL Server stand-in once, with the schema and the logins of this user, BOB and
-    ''' CAROL (password "secret"), and empties its tables. Gives the server's address.
+    ''' Starts the SQL Server stand-in once, with the schema and the logins of this user and BOB
+    ''' (password "secret"), and empties its tables. Gives the server's address.
     ''' </summary>
     Public Shared Function Database() As String
         If server Is Nothing Then
             Dim built As String = AppDomain.CurrentDomain.BaseDirectory
             Dim dll As String = Path.GetFullPath(Path.Combine(built, "..", "..", "..", "..", "stubs", "SqlServer", "bin", New DirectoryInfo(built).Parent.Name, "net10.0", "SqlServer.dll"))
-            server = Process.Start(New ProcessStartInfo("dotnet", String.Format("""{0}"" 0 ""{1}"" ""{2}"" ""{3}:secret"" BOB:secret CAROL:secret", dll, Path.Combine(Folder, "data"), Path.Combine(built, "SnipPit.sql"), Environment.UserName)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            server = Process.Start(New ProcessStartInfo("dotnet", String.Format("""{0}"" 0 ""{1}"" ""{2}"" ""{3}:secret"" BOB:secret", dll, Path.Combine(Folder, "data"), Path.Combine(built, "SnipPit.sql"), Environment.UserName)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() server.Kill()
             address = server.StandardOutput.ReadLine().Replace("listening on ", "")
         End If
@@ -86,15 +86,6 @@ Public Class Harness
         ui.Start()
         ui.Join()
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
-    End Sub
-
-    ''' <summary>Lets the UI thread handle what is queued, so modeless forms and timers go on.</summary>
-    Public Shared Sub Pump(Optional ByVal milliseconds As Integer = 200)
-        Dim until As Date = Now.AddMilliseconds(milliseconds)
-        Do While Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
     End Sub
 
     ''' <summary>Finds a control of a form by its name.</summary>

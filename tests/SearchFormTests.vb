@@ -188,6 +188,6 @@ Public Class SearchFormTests
                 Assert.All(Harness.Messages, Sub(message) Assert.Contains("To properly select a record, click the cursor on the far left column", message))
                 Assert.False(form.IsDisposed)
             End Sub)
-        Assert.Equal(3, Harness.Execute("Select ID from Snippets where Private=0 or Code like 'code of%'").Count)
+        Assert.Equal({"code of join", "code of open file", "code of secret"}, Harness.Execute("Select Code from Snippets order by Code"))
     End Sub
 End Class

@@ -32,7 +32,7 @@ Module Program
             Dim worker As New Threading.Thread(Sub()
                                                    Try
                                                        session.Serve()
-                                                   Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is EndOfStreamException
+                                                   Catch ex As IOException
                                                    Finally
                                                        session.Database.Close()
                                                        client.Close()

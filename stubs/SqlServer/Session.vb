@@ -7,7 +7,7 @@ Public Class Session
     Private ReadOnly stream As Stream
     Public ReadOnly Database As New Catalog()
     Private packetId As Byte
-    Private reply As New MemoryStream()
+    Private ReadOnly reply As New MemoryStream()
     Private ReadOnly output As New BinaryWriter(reply)
     ''' <summary>SQL_Latin1_General_CP1_CI_AS, the server's default collation.</summary>
     Private Shared ReadOnly Collation As Byte() = {&H9, &H4, &HD0, &H0, &H34}
