@@ -20,7 +20,5 @@ until [ "$(wc -l < run/server.log)" -ge 1 ]; do sleep 0.2; done
 printf '%s\r\n-1\r\n%s\r\n' "$(sed -n 's/^listening on //p' run/server.log)" "$password" > "run/C:/Program Files/SnipPit/SnipPit.ini"
 cd run
 export MONO_IOMAP=all
-# The host's LocaleID comes from the culture; C and POSIX name no language, so English it is.
-case "${LANG:-C}" in C | C.* | POSIX) export LANG=en_US.UTF-8 ;; esac
 host=(mono ../stubs/VisualStudio/bin/Debug/net48/VisualStudio.exe ../src/bin/Debug/net48/SnipPit.AddIn)
 if [ -n "${DISPLAY:-}" ]; then "${host[@]}"; else xvfb-run -a -s "-screen 0 1280x1024x24" "${host[@]}"; fi

@@ -67,8 +67,6 @@ Public Class Harness
         Dim failure As Exception = Nothing
         Dim ui As New Threading.Thread(
             Sub()
-                ' The host's LocaleID comes from the culture: the tests run as an English user.
-                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
                 Dim watcher As New Timer With {.Interval = 50}
                 AddHandler watcher.Tick, AddressOf Answer
                 watcher.Start()

@@ -85,9 +85,10 @@ Public Class Ide
         End Get
     End Property
 
+    ''' <summary>The language of the host's own menus: English (United States).</summary>
     Public ReadOnly Property LocaleID As Integer
         Get
-            Return Globalization.CultureInfo.CurrentCulture.LCID
+            Return 1033
         End Get
     End Property
 
