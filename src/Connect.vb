@@ -117,11 +117,19 @@ Public Class Connect
 
                 Dim commandSend As Command
                 Dim commandGet As Command
-                commandSend = m_objDTE.Commands.AddNamedCommand(m_objAddIn, m_NAME_COMMAND1, "Send to SnipPit", "Send to SnipPit", True, 59, _
+                ' A command that already exists from an earlier setup pass is refused with an
+                ' ArgumentException and kept, as for the Tools menu command above.
+                Try
+                    commandSend = m_objDTE.Commands.AddNamedCommand(m_objAddIn, m_NAME_COMMAND1, "Send to SnipPit", "Send to SnipPit", True, 59, _
                                                                     Nothing, 16)
+                Catch argumentException As System.ArgumentException
+                End Try
 
-                commandGet = m_objDTE.Commands.AddNamedCommand(m_objAddIn, m_NAME_COMMAND2, "Get/Edit from SnipPit", "Get/Edit from SnipPit", True, 59, _
+                Try
+                    commandGet = m_objDTE.Commands.AddNamedCommand(m_objAddIn, m_NAME_COMMAND2, "Get/Edit from SnipPit", "Get/Edit from SnipPit", True, 59, _
                                                                     Nothing, 16)
+                Catch argumentException As System.ArgumentException
+                End Try
 
 
                 Return
@@ -250,7 +258,7 @@ Public Class Connect
                     ByRef varOut As Object, _
                     ByRef handled As Boolean) Implements IDTCommandTarget.Exec
 
-        ' Only the Tools menu command path below sets this to True.
+        ' Each command that runs sets this to True.
         handled = False
 
         Try
@@ -264,14 +272,15 @@ Public Class Connect
               objSnipPitForm.copytext = objTextDoc.Selection.Text.ToString
               ' Show is modeless, so Exec returns while the form is still open.
               objSnipPitForm.Show()
+              handled = True
 
           Case m_objAddIn.ProgID & "." & m_NAME_COMMAND2
               Dim objTextDoc As TextDocument = m_objDTE.ActiveDocument.Object("TextDocument")
               Dim objSnipPitForm As New frmSnipPit_Get
-              objSnipPitForm.Show()
-              ' The form is modeless, so this pastes whatever the clipboard holds at invocation,
-              ' before anything is chosen in the form.
-              objTextDoc.Selection.Paste()
+              ' The form is modal, so the paste waits until it closes, and comes only when Copy
+              ' put the chosen snippet on the clipboard.
+              If objSnipPitForm.ShowDialog() = DialogResult.OK Then objTextDoc.Selection.Paste()
+              handled = True
 
       End Select
             ' The Tools menu command opens the start window seeded with clipboard text rather than
@@ -279,7 +288,8 @@ Public Class Connect
             If executeOption = EnvDTE.vsCommandExecOption.vsCommandExecOptionDoDefault Then
                 If (commandName = "SnipPit.Connect.SnipPit") Then
                     Dim frmSnipPitmain As New frmMain
-                    Dim objTextDoc As TextDocument = m_objDTE.ActiveDocument.Object("TextDocument")
+                    ' Nothing when no document is open; the start window does not need one.
+                    Dim objTextDoc As TextDocument = If(m_objDTE.ActiveDocument Is Nothing, Nothing, m_objDTE.ActiveDocument.Object("TextDocument"))
                     ' Empty when the clipboard holds no text.
                     frmSnipPitmain.copytext = My.Computer.Clipboard.GetText()
                     frmSnipPitmain.Show()

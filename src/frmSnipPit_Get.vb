@@ -345,6 +345,7 @@ Public Class frmSnipPit_Get
             ' at most one row.
             My.Computer.Clipboard.SetText(dgvSnippets(7, dgvSnippets.SelectedRows.Item(0).Index).Value.ToString())
             MsgBox("your code snippet is now in the clipboard, paste away...")
+            Me.DialogResult = DialogResult.OK
             Me.Close()
         Catch ex As Exception
             MsgBox("Error: You did not select a record properly. To properly select a record, click the cursor on the far left column (the row pointer) which will highlight the entire row and then press the 'Copy To Clipboard' button")

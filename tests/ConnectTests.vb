@@ -75,17 +75,39 @@ Public Class ConnectTests
             End Sub)
     End Sub
 
+    ''' <summary>Once the search form is shown, does what a user does on it.</summary>
+    Private Shared Sub OnTheSearchForm(ByVal use As Action(Of Form))
+        Dim watch As New Timer With {.Interval = 100}
+        AddHandler watch.Tick,
+            Sub()
+                Dim form = Application.OpenForms.OfType(Of SnipPit.frmSnipPit_Get)().FirstOrDefault(Function(shown) shown.Visible)
+                If form Is Nothing Then Return
+                watch.Stop()
+                use(form)
+            End Sub
+        watch.Start()
+    End Sub
+
     <Fact>
-    Public Sub GetEditOpensTheSearchFormAndPastesTheClipboardAtTheCursor()
+    Public Sub GetEditPastesTheCopiedSnippetAtTheCursorOnceTheSearchFormCloses()
         Harness.Settings(Harness.Database(), "-1", "secret")
+        Harness.Execute("Insert into Snippets (Name,Author,Language,Private,Description,Notes,Code) VALUES ('HELLO','BOB','VB',0,'','','pasted')")
         Harness.Run(
             Sub()
                 Dim window = Host()
                 window.Editor.Text = "ab"
                 window.Editor.Select(1, 0)
-                Clipboard.SetText("pasted")
+                Clipboard.SetText("old")
+                OnTheSearchForm(Sub(form) Harness.Click(form, "btnClose"))
                 Choose(SnipPitMenu(window), "Get/Edit from SnipPit")
-                Assert.Single(Application.OpenForms.OfType(Of SnipPit.frmSnipPit_Get)())
+                Assert.Equal("ab", window.Editor.Text)
+                OnTheSearchForm(
+                    Sub(form)
+                        Harness.Click(form, "btnSearch")
+                        Harness.Find(Of DataGridView)(form, "dgvSnippets").Rows(0).Selected = True
+                        Harness.Click(form, "btnCopy")
+                    End Sub)
+                Choose(SnipPitMenu(window), "Get/Edit from SnipPit")
                 Assert.Equal("apastedb", window.Editor.Text)
             End Sub)
     End Sub
@@ -96,6 +118,7 @@ Public Class ConnectTests
         Harness.Run(
             Sub()
                 Dim window = Host()
+                window.Editor.Visible = False   ' no document open
                 Clipboard.SetText("from the clipboard")
                 Choose(window.Tools.DropDownItems, "SnipPit")
                 Dim start = Application.OpenForms.OfType(Of SnipPit.frmMain)().Single()

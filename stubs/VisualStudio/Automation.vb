@@ -92,9 +92,10 @@ Public Class Ide
         End Get
     End Property
 
+    ''' <summary>The editor's file; Nothing while the editor is hidden, as when no document is open.</summary>
     Public ReadOnly Property ActiveDocument As EditorDocument
         Get
-            Return New EditorDocument(window.Editor)
+            Return If(window.Editor.Visible, New EditorDocument(window.Editor), Nothing)
         End Get
     End Property
 End Class
