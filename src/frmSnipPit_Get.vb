@@ -39,8 +39,8 @@ Public Class frmSnipPit_Get
             Do While (mysubstr.IndexOf(delimiter) > 0)
                 ' IndexOf is zero-based and Mid is one-based, so start IndexOf + 2 is the
                 ' character just after the space. Example: in "SQL JOIN" the space is at 3, so Mid
-                ' starts at 5 and leaves "JOIN".
-                mysubstr = Mid(mysubstr, mysubstr.IndexOf(delimiter) + 2, mysubstr.Length)
+                ' starts at 5 and leaves "JOIN". LTrim drops any further spaces between the words.
+                mysubstr = LTrim(Mid(mysubstr, mysubstr.IndexOf(delimiter) + 2, mysubstr.Length))
                 If (mysubstr.IndexOf(delimiter) > 0) Then
                     myarraycount = myarraycount + 1
                     keywords(myarraycount) = CType(Mid(mysubstr, 1, mysubstr.IndexOf(delimiter)), String)
@@ -199,8 +199,9 @@ Public Class frmSnipPit_Get
         Catch ex As Exception
             MsgBox("Error:" + Constants.vbCrLf + ex.Message)
         End Try
+        Dim myFile As System.IO.StreamReader = Nothing
         Try
-            Dim myFile As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(inifile)   'Open text file to read ini from
+            myFile = My.Computer.FileSystem.OpenTextFileReader(inifile)   'Open text file to read ini from
             thedb = Trim(myFile.ReadLine())       ' Read line from file and assign it to the global variable for use by this proc/form
             If (thedb = "my_database_server_name[\my_instance_name(if any)]") Then
                 MsgBox("You have not modified the 'SnipPit.ini' file in your '%ProgramFiles%\SnipPit' directory.  You must modify this file in order to successfully run SnipPit!")
@@ -216,16 +217,16 @@ Public Class frmSnipPit_Get
             myFile.Close()    ' Close text file
         Catch ex As Exception
             MsgBox("Error:" + Constants.vbCrLf + ex.Message)
-            ' Me.Close does not leave this method, so the connection code below still runs after a
-            ' failure here.
+            If myFile IsNot Nothing Then myFile.Close()
             Me.Close()        ' Close application
+            Exit Sub
         End Try
 
         lblThedb.Text = thedb
         lblThedb.Update()
 
         Dim conn As String
-        Dim dbconn As SqlClient.SqlConnection
+        Dim dbconn As SqlClient.SqlConnection = Nothing
         Dim mysel As String
         Dim dbcmd As SqlClient.SqlCommand
         Dim dbreader As SqlClient.SqlDataReader
@@ -283,6 +284,7 @@ Public Class frmSnipPit_Get
             dbconn.Close()
         Catch ex As Exception
             MsgBox("Error:" + Constants.vbCrLf + ex.Message)
+            If dbconn IsNot Nothing Then dbconn.Close()
         End Try
 
         Try
@@ -299,6 +301,7 @@ Public Class frmSnipPit_Get
             dbconn.Close()
         Catch ex As Exception
             MsgBox("Error:" + Constants.vbCrLf + ex.Message)
+            If dbconn IsNot Nothing Then dbconn.Close()
         End Try
 
     End Sub
@@ -356,7 +359,7 @@ Public Class frmSnipPit_Get
     'OWNED BY THE CURRENT SIGNED IN USER (THAT THEY ARE THE SNIPPET AUTHOR)
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         Dim conn As String
-        Dim dbconn As SqlClient.SqlConnection
+        Dim dbconn As SqlClient.SqlConnection = Nothing
         Dim dbcmd As SqlClient.SqlCommand
         Dim mysel As String
         Dim myid As Integer
@@ -398,6 +401,7 @@ Public Class frmSnipPit_Get
             Call btnSearch_Click(sender, e)     'Refresh datagridview virtual control
         Catch ex As Exception
             MsgBox("Error: You did not select a record properly. To properly select a record, click the cursor on the far left column (the row pointer) which will highlight the entire row and then press the 'Copy To Clipboard' button")
+            If dbconn IsNot Nothing Then dbconn.Close()
         End Try
     End Sub
 
@@ -406,7 +410,7 @@ Public Class frmSnipPit_Get
     'It makes the snippet Public.
     Private Sub btnFlip_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlip.Click
         Dim conn As String
-        Dim dbconn As SqlClient.SqlConnection
+        Dim dbconn As SqlClient.SqlConnection = Nothing
         Dim dbcmd As SqlClient.SqlCommand
         Dim mysel As String
         Dim myid As Integer
@@ -440,6 +444,7 @@ Public Class frmSnipPit_Get
             Call btnSearch_Click(sender, e)     'Refresh datagridview virtual control
         Catch ex As Exception
             MsgBox("Error: You did not select a record properly. To properly select a record, click the cursor on the far left column (the row pointer) which will highlight the entire row and then press the 'Copy To Clipboard' button")
+            If dbconn IsNot Nothing Then dbconn.Close()
         End Try
     End Sub
 
@@ -489,7 +494,7 @@ Public Class frmSnipPit_Get
     'THIS UPDATES THE CODE OF THE CURRENT (SELECTED) SNIPPET/ROW.
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Dim conn As String
-        Dim dbconn As SqlClient.SqlConnection
+        Dim dbconn As SqlClient.SqlConnection = Nothing
         Dim dbcmd As SqlClient.SqlCommand
         Dim mysel As String
         Dim myid As Integer
@@ -525,6 +530,7 @@ Public Class frmSnipPit_Get
             Call btnSearch_Click(sender, e)     'Refresh datagridview virtual control
         Catch ex As Exception
             MsgBox("Error: No Snippet record was selected. To properly select a record, click the cursor on the far left column (the row pointer) which will highlight the entire row and then press the 'Save Changes' button")
+            If dbconn IsNot Nothing Then dbconn.Close()
         End Try
 
     End Sub

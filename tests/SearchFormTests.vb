@@ -62,9 +62,9 @@ Public Class SearchFormTests
             Sub()
                 Dim form = Open()
                 Assert.Equal({"ALL", Environment.UserName, "BOB"}, Harness.Find(Of ComboBox)(form, "cmbAuthor").Items.Cast(Of String)())
-                Harness.Find(Of TextBox)(form, "txtKeywords").Text = "file io"
-                Assert.Equal({"OPEN FILE"}, Search(form))
-                Assert.Equal("1", Harness.Find(Of Label)(form, "lblNumrows").Text)
+                Harness.Find(Of TextBox)(form, "txtKeywords").Text = "file io  join"
+                Assert.Equal({"JOIN TABLES", "OPEN FILE"}, Search(form))
+                Assert.Equal("2", Harness.Find(Of Label)(form, "lblNumrows").Text)
                 Assert.False(Harness.Find(Of DataGridView)(form, "dgvSnippets").Columns(0).Visible)
                 Assert.False(Harness.Find(Of DataGridView)(form, "dgvSnippets").Columns(7).Visible)
                 Assert.Empty(Harness.Messages)
