@@ -61,6 +61,7 @@ Public Class frmSnipPit
                     mysqlnewconn.Close()
                 End If
                 mydatareader.Close()
+                mysqlconn.Close()
             Catch dbexcept As Exception
                 ' display error message
                 MsgBox("Error:" + Chr(13) + Chr(10) + dbexcept.Message)
@@ -121,8 +122,8 @@ Public Class frmSnipPit
             ' now lets add the keywords
             Dim mysnippetid As String
             ' The new ID is found again by Name and Author. If several snippets share that pair,
-            ' the first row the server returns is used.
-            Dim mysqlidstr As String = "Select ID from snippets where Name=@Name AND Author=@Author"
+            ' the newest, with the highest ID, comes first.
+            Dim mysqlidstr As String = "Select ID from snippets where Name=@Name AND Author=@Author order by ID desc"
             myconstring = "server=" + thedb + ";uid=" + myusername + ";pwd=" + mypwd + ";initial catalog=""SnipPit"""
             Dim idconn As SqlConnection = New SqlConnection(myconstring)
             Dim idcomm As SqlCommand = New SqlCommand(mysqlidstr, idconn)
@@ -177,7 +178,7 @@ Public Class frmSnipPit
     End Sub
 
     Private Sub frmSnipPit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim myreader As StreamReader
+        Dim myreader As StreamReader = Nothing
         Try
             myreader = My.Computer.FileSystem.OpenTextFileReader(inifile)
             thedb = Trim(myreader.ReadLine())
@@ -198,9 +199,9 @@ Public Class frmSnipPit
         Catch dbexcept As Exception
             ' display error message
             MsgBox("Error:" + Chr(13) + Chr(10) + dbexcept.Message)
-            ' Close does not leave this handler, so the steps below still run with whatever
-            ' settings were read.
+            If myreader IsNot Nothing Then myreader.Close()
             Me.Close()
+            Exit Sub
         End Try
         lblThedb.Text = thedb
         lblThedb.Update()
@@ -355,7 +356,7 @@ Public Class frmSnipPit
     End Sub
 
     ''' <summary>
-    ''' Splits on single spaces into keywords(1..n) and returns n; index 0 stays unused. For
+    ''' Splits on spaces into keywords(1..n) and returns n; index 0 stays unused. For
     ''' example, "SQL JOIN DATE" gives keywords(1)="SQL", (2)="JOIN", (3)="DATE" and returns 3. An
     ''' empty string returns 0.
     ''' </summary>
@@ -374,8 +375,8 @@ Public Class frmSnipPit
             Do While mynewstring.IndexOf(myspace) > 0
                 ' IndexOf is 0-based and Mid is 1-based, so +1 gives the space's position and
                 ' another +1 starts just after it. "JOIN DATE" has its space at index 4, so Mid
-                ' from 6 gives "DATE".
-                mynewstring = Mid(mynewstring, CType(mynewstring.IndexOf(myspace) + 2, Integer), mynewstring.Length)
+                ' from 6 gives "DATE". LTrim drops any further spaces between the words.
+                mynewstring = LTrim(Mid(mynewstring, CType(mynewstring.IndexOf(myspace) + 2, Integer), mynewstring.Length))
                 If mynewstring.IndexOf(myspace) > 0 Then
                     mytempint = mytempint + 1
                     keywords(mytempint) = Mid(mynewstring, 1, mynewstring.IndexOf(myspace))
