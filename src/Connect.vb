@@ -121,13 +121,13 @@ Public Class Connect
                 ' ArgumentException and kept, as for the Tools menu command above.
                 Try
                     commandSend = m_objDTE.Commands.AddNamedCommand(m_objAddIn, m_NAME_COMMAND1, "Send to SnipPit", "Send to SnipPit", True, 59, _
-                                                                    Nothing, 16)
+                                                                    Nothing, vsCommandDisabledFlags.vsCommandDisabledFlagsGrey)
                 Catch argumentException As System.ArgumentException
                 End Try
 
                 Try
                     commandGet = m_objDTE.Commands.AddNamedCommand(m_objAddIn, m_NAME_COMMAND2, "Get/Edit from SnipPit", "Get/Edit from SnipPit", True, 59, _
-                                                                    Nothing, 16)
+                                                                    Nothing, vsCommandDisabledFlags.vsCommandDisabledFlagsGrey)
                 Catch argumentException As System.ArgumentException
                 End Try
 
