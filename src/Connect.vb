@@ -225,7 +225,7 @@ Public Class Connect
             If (commandName = "SnipPit.Connect.SnipPit") Then
                 status = CType(vsCommandStatus.vsCommandStatusEnabled + vsCommandStatus.vsCommandStatusSupported, vsCommandStatus)
             Else
-                status = CType(vsCommandStatus.vsCommandStatusUnsupported, vsCommandStatus)
+                status = vsCommandStatus.vsCommandStatusUnsupported
             End If
         End If
 
@@ -288,8 +288,6 @@ Public Class Connect
             If executeOption = EnvDTE.vsCommandExecOption.vsCommandExecOptionDoDefault Then
                 If (commandName = "SnipPit.Connect.SnipPit") Then
                     Dim frmSnipPitmain As New frmMain
-                    ' Nothing when no document is open; the start window does not need one.
-                    Dim objTextDoc As TextDocument = If(m_objDTE.ActiveDocument Is Nothing, Nothing, m_objDTE.ActiveDocument.Object("TextDocument"))
                     ' Empty when the clipboard holds no text.
                     frmSnipPitmain.copytext = My.Computer.Clipboard.GetText()
                     frmSnipPitmain.Show()
