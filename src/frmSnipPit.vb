@@ -376,7 +376,7 @@ Public Class frmSnipPit
                 ' IndexOf is 0-based and Mid is 1-based, so +1 gives the space's position and
                 ' another +1 starts just after it. "JOIN DATE" has its space at index 4, so Mid
                 ' from 6 gives "DATE". LTrim drops any further spaces between the words.
-                mynewstring = LTrim(Mid(mynewstring, CType(mynewstring.IndexOf(myspace) + 2, Integer), mynewstring.Length))
+                mynewstring = LTrim(Mid(mynewstring, mynewstring.IndexOf(myspace) + 2, mynewstring.Length))
                 If mynewstring.IndexOf(myspace) > 0 Then
                     mytempint = mytempint + 1
                     keywords(mytempint) = Mid(mynewstring, 1, mynewstring.IndexOf(myspace))

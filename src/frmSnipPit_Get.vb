@@ -34,7 +34,7 @@ Public Class frmSnipPit_Get
         Try
             If (mysubstr.IndexOf(delimiter) > 0) Then
                 myarraycount = myarraycount + 1
-                keywords(myarraycount) = CType(Mid(mysubstr, 1, mysubstr.IndexOf(delimiter)), String)
+                keywords(myarraycount) = Mid(mysubstr, 1, mysubstr.IndexOf(delimiter))
             End If
             Do While (mysubstr.IndexOf(delimiter) > 0)
                 ' IndexOf is zero-based and Mid is one-based, so start IndexOf + 2 is the
@@ -43,7 +43,7 @@ Public Class frmSnipPit_Get
                 mysubstr = LTrim(Mid(mysubstr, mysubstr.IndexOf(delimiter) + 2, mysubstr.Length))
                 If (mysubstr.IndexOf(delimiter) > 0) Then
                     myarraycount = myarraycount + 1
-                    keywords(myarraycount) = CType(Mid(mysubstr, 1, mysubstr.IndexOf(delimiter)), String)
+                    keywords(myarraycount) = Mid(mysubstr, 1, mysubstr.IndexOf(delimiter))
                 End If
             Loop
             ' The last word has no space after it and is added here. Example: "SQL JOIN" gives
@@ -51,7 +51,7 @@ Public Class frmSnipPit_Get
             ' 0.
             If (mystring.Length > 0) Then
                 myarraycount = myarraycount + 1
-                keywords(myarraycount) = CType(Mid(mysubstr, 1, mysubstr.Length), String)
+                keywords(myarraycount) = Mid(mysubstr, 1, mysubstr.Length)
             End If
             Return myarraycount
         Catch Y As Exception
@@ -377,7 +377,7 @@ Public Class frmSnipPit_Get
             End If
 
             ' myid was converted to Integer, so only digits reach the concatenated statement.
-            mysel = "Delete from Snippets Where ID=" & CType(myid, String) & ""
+            mysel = "Delete from Snippets Where ID=" & myid
 
             conn = "server=" & thedb & ";uid=" & myusername & ";pwd=" & mypwd + ";initial catalog=" & Chr(34) & "SnipPit" & Chr(34)
 
@@ -424,7 +424,7 @@ Public Class frmSnipPit_Get
                 MsgBox("Sorry, the selected snippet is not yours to edit.")
                 Exit Sub
             End If
-            mysel = "Update Snippets Set Private=" & "0" & " Where ID=" & CType(myid, String) & ""
+            mysel = "Update Snippets Set Private=" & "0" & " Where ID=" & myid
 
             conn = "server=" & thedb & ";uid=" & myusername & ";pwd=" & mypwd + ";initial catalog=" & Chr(34) & "SnipPit" & Chr(34)
 
@@ -485,7 +485,7 @@ Public Class frmSnipPit_Get
         Try
             ' When no whole row is selected, Item(0) throws, the exception is ignored, and txtCode
             ' keeps its previous text.
-            txtCode.Text = CType(dgvSnippets(7, dgvSnippets.SelectedRows.Item(0).Index).Value.ToString(), String)
+            txtCode.Text = dgvSnippets(7, dgvSnippets.SelectedRows.Item(0).Index).Value.ToString()
         Catch ex As Exception
         End Try
     End Sub
@@ -509,7 +509,7 @@ Public Class frmSnipPit_Get
                 Exit Sub
             End If
             ' The new code goes in as a parameter, so any text in txtCode is stored as entered.
-            mysel = "Update Snippets set Code=@code from Snippets Where ID=" & CType(myid, String) & ""
+            mysel = "Update Snippets set Code=@code from Snippets Where ID=" & myid
 
             conn = "server=" & thedb & ";uid=" & myusername & ";pwd=" & mypwd + ";initial catalog=" & Chr(34) & "SnipPit" & Chr(34)
 
