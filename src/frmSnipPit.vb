@@ -21,7 +21,7 @@ Public Class frmSnipPit
         Dim myresults As Integer
         ' A checked box gives -1 and an unchecked one gives 0. The number is put into the Snippets
         ' insert text as the Private value.
-        Dim mypublic As Integer = IIf(chkPrivate.Checked, -1, 0)
+        Dim myprivate As Integer = IIf(chkPrivate.Checked, -1, 0)
         ' Upper-casing must come before the lookups so the existence checks and the inserts see
         ' the same text. The author is only changed in manual mode, where the login comes from the
         ' typed name.
@@ -101,7 +101,7 @@ Public Class frmSnipPit
             mylangdatareader.Close()
             mylangconn.Close()
             'create sql statement, open connection and insert data
-            mysqlstr = "Insert into Snippets (Name,Author,Language,Private,Description,Notes,Code) VALUES (@Name,@Author,@Language," & mypublic & ",@Description,@Notes,@Code)"
+            mysqlstr = "Insert into Snippets (Name,Author,Language,Private,Description,Notes,Code) VALUES (@Name,@Author,@Language," & myprivate & ",@Description,@Notes,@Code)"
             myconstring = "server=" + thedb + ";uid=" + myusername + ";pwd=" + mypwd + ";initial catalog=""SnipPit"""
             Dim myconn As SqlConnection = New SqlConnection(myconstring)
             Dim mycomm As SqlCommand = New SqlCommand(mysqlstr, myconn)
@@ -226,14 +226,14 @@ Public Class frmSnipPit
                     MsgBox("Invalid username, please retry ...")
                     mydatareader.Close()
                     mysqlconn.Close()
-                    Dim mysnippitconn As frmSnipPit_Get
-                    mysnippitconn = New frmSnipPit_Get()
+                    Dim myform As frmSnipPit_Get
+                    myform = New frmSnipPit_Get()
                     Me.Close()
-                    mysnippitconn.Show()
+                    myform.Show()
                     Exit Sub
                 End If
                 mydatareader.Close()
-                mysqlconn.close()
+                mysqlconn.Close()
             Catch dbexcept As Exception
                 ' display error message
                 MsgBox("Error:" + Chr(13) + Chr(10) + dbexcept.Message)
@@ -362,15 +362,15 @@ Public Class frmSnipPit
     ''' </summary>
     Private Function parsekeywords(ByVal mystring As String) As Integer
         Dim myspace As String = " "
-        Dim mytempint As Integer = 0
+        Dim myarraycount As Integer = 0
         Dim mynewstring As String = ""
         mynewstring = Trim(mystring)
         Try
             If mynewstring.IndexOf(myspace) > 0 Then
-                mytempint = mytempint + 1
+                myarraycount = myarraycount + 1
                 ' IndexOf of the first space equals the length of the first word. "SQL JOIN" has
                 ' its space at 3, so Mid(s, 1, 3) gives "SQL".
-                keywords(mytempint) = Mid(mynewstring, 1, mynewstring.IndexOf(myspace))
+                keywords(myarraycount) = Mid(mynewstring, 1, mynewstring.IndexOf(myspace))
             End If
             Do While mynewstring.IndexOf(myspace) > 0
                 ' IndexOf is 0-based and Mid is 1-based, so +1 gives the space's position and
@@ -378,22 +378,22 @@ Public Class frmSnipPit
                 ' from 6 gives "DATE". LTrim drops any further spaces between the words.
                 mynewstring = LTrim(Mid(mynewstring, mynewstring.IndexOf(myspace) + 2, mynewstring.Length))
                 If mynewstring.IndexOf(myspace) > 0 Then
-                    mytempint = mytempint + 1
-                    keywords(mytempint) = Mid(mynewstring, 1, mynewstring.IndexOf(myspace))
+                    myarraycount = myarraycount + 1
+                    keywords(myarraycount) = Mid(mynewstring, 1, mynewstring.IndexOf(myspace))
                 End If
             Loop
             ' This tests the untrimmed argument. A string of only spaces still counts one empty
             ' keyword, which the caller avoids by trimming first.
             If mystring.Length > 0 Then
-                mytempint = mytempint + 1
-                keywords(mytempint) = Mid(mynewstring, 1, mynewstring.Length)
+                myarraycount = myarraycount + 1
+                keywords(myarraycount) = Mid(mynewstring, 1, mynewstring.Length)
             End If
         Catch dbexcept As Exception
             ' display error message
             MsgBox("Error:" + Chr(13) + Chr(10) + dbexcept.Message)
             Me.Close()
         End Try
-        Return mytempint
+        Return myarraycount
     End Function
 
     Public copytext As String = ""
