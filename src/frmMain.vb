@@ -8,16 +8,16 @@ Public Class frmMain
 
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
 
-        Dim frmsplash As New frmSnipPit
-        frmsplash.copytext = copytext
+        Dim objSnipPitForm As New frmSnipPit
+        objSnipPitForm.copytext = copytext
         Me.Close()
-        frmsplash.Show()
+        objSnipPitForm.Show()
     End Sub
 
     Private Sub btnGet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGet.Click
 
-        Dim frmsplash As New frmSnipPit_Get
+        Dim objSnipPitForm As New frmSnipPit_Get
         Me.Close()
-        frmsplash.Show()
+        objSnipPitForm.Show()
     End Sub
 End Class

@@ -54,8 +54,8 @@ Public Class frmSnipPit_Get
                 keywords(myarraycount) = Mid(mysubstr, 1, mysubstr.Length)
             End If
             Return myarraycount
-        Catch Y As Exception
-            MsgBox("Error:" + Constants.vbCrLf + Y.Message)
+        Catch ex As Exception
+            MsgBox("Error:" + Constants.vbCrLf + ex.Message)
         End Try
     End Function
 
@@ -475,8 +475,8 @@ Public Class frmSnipPit_Get
             For i = 0 To langs.Length - 1
                 langs(i) = ""
             Next
-        Catch E As Exception
-            MsgBox("Error:" + Constants.vbCrLf + E.Message)
+        Catch ex As Exception
+            MsgBox("Error:" + Constants.vbCrLf + ex.Message)
         End Try
     End Sub
 
