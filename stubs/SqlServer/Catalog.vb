@@ -79,9 +79,9 @@ Public Class Catalog
             End Using
         End Using
         For Each column In columns
-            For Each happening In {"INSERT", "UPDATE"}
+            For Each operation In {"INSERT", "UPDATE"}
                 NonQuery(String.Format("CREATE TRIGGER IF NOT EXISTS [{0}_{1}_{2}] AFTER {2} ON [{0}] WHEN NEW.[{1}] NOT IN (0, 1) " &
-                                       "BEGIN UPDATE [{0}] SET [{1}] = 1 WHERE rowid = NEW.rowid; END", column(0), column(1), happening))
+                                       "BEGIN UPDATE [{0}] SET [{1}] = 1 WHERE rowid = NEW.rowid; END", column(0), column(1), operation))
             Next
         Next
     End Sub
