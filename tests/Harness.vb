@@ -35,16 +35,16 @@ Public Class Harness
             Dim dll As String = Path.GetFullPath(Path.Combine(built, "..", "..", "..", "..", "stubs", "SqlServer", "bin", New DirectoryInfo(built).Parent.Name, "net10.0", "SqlServer.dll"))
             server = Process.Start(New ProcessStartInfo("dotnet", String.Format("""{0}"" 0 ""{1}"" ""{2}"" ""{3}:secret"" BOB:secret", dll, Path.Combine(Folder, "data"), Path.Combine(built, "SnipPit.sql"), Environment.UserName)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() server.Kill()
-            address = server.StandardOutput.ReadLine().Replace("listening on ", "")
+            Address = server.StandardOutput.ReadLine().Replace("listening on ", "")
         End If
         Execute("Delete from Keywords; Delete from Snippets; Delete from Authors; Delete from Languages")
-        Return address
+        Return Address
     End Function
 
     ''' <summary>Runs SQL on the stand-in as this user; gives the first column of each row.</summary>
     Public Shared Function Execute(ByVal sql As String) As List(Of String)
         Dim values As New List(Of String)
-        Using connection As New Data.SqlClient.SqlConnection("server=" & address & ";uid=" & Environment.UserName & ";pwd=secret;initial catalog=SnipPit")
+        Using connection As New Data.SqlClient.SqlConnection("server=" & Address & ";uid=" & Environment.UserName & ";pwd=secret;initial catalog=SnipPit")
             connection.Open()
             Using reader = New Data.SqlClient.SqlCommand(sql, connection).ExecuteReader()
                 While reader.Read()
